@@ -27,7 +27,6 @@ int ioctl(int fd, unsigned long request, ...)
         case TIOCMBIS: lines |= *arg; return 0;
         case TIOCMBIC: lines &= ~*arg; return 0;
         }
-        errno = ENOTTY;
     }
     return result;
 }
