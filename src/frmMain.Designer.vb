@@ -55,6 +55,7 @@ Partial Class frmMain
         'SerialPort1
         '
         Me.SerialPort1.PortName = "COM4"
+        Me.SerialPort1.ReadTimeout = 500
         '
         'GroupBox1
         '

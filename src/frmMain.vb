@@ -64,7 +64,8 @@ Public Class frmMain
         'first byte is always header
         newFrame(0) = &HAA
         'Address is second byte (always)
-        newFrame(1) = Val(Me.inpAddress.Text)
+        ' Text that is not a number from 0 to 255 leaves it 0 instead of overflowing.
+        Byte.TryParse(Me.inpAddress.Text, newFrame(1))
         'command is third byte
         newFrame(2) = command
         ' CByte throws if byte4 is outside 0 to 255.
@@ -76,8 +77,10 @@ Public Class frmMain
     Public Function sendRequest(requestFrame As Byte()) As Byte()
         Try
             Dim numBytes As Integer
+            SerialPort1.DiscardInBuffer()
             SerialPort1.Write(requestFrame, 0, 26)
-            numBytes = SerialPort1.BytesToRead
+            ' Every reply is 26 bytes; ReadByte waits up to ReadTimeout for each one to arrive.
+            numBytes = 26
             ' Length is numBytes + 1, so a 26-byte reply gives the 27-element array that
             ' isDataValid requires.
             Dim ReadData(numBytes) As Byte

@@ -70,6 +70,22 @@ Public Class SerialJobTests
             Assert.True(form.tmrReader.Enabled)
             Assert.False(form.tmrConnectionAttempts.Enabled)
         End Using
+        ' With an earlier reply left unread, a request must still get its own reply.
+        Using form As New frmMain()
+            form.SerialPort1.PortName = "COM7"
+            form.SerialPort1.Open()
+            Dim request(25) As Byte
+            request(0) = 170
+            request(2) = 38
+            request(25) = 208
+            form.SerialPort1.Write(request, 0, 26)
+            Threading.Thread.Sleep(300)
+            request(2) = 49
+            request(25) = 219
+            Dim reply As Byte() = form.sendRequest(request)
+            Assert.True(form.isDataValid(reply))
+            Assert.Equal(49, reply(2))
+        End Using
     End Sub
 
     <Fact>
@@ -86,6 +102,10 @@ Public Class SerialJobTests
             Assert.True(FrmMainTests.WaitFor(Function() form.lblShortCut.Text = "NO"))
             Type("off")
             Assert.True(FrmMainTests.WaitFor(Function() form.lblOutput.Text = "OFF"))
+            ' An address typed above 255 while polling must not throw from the timer.
+            form.inpAddress.Text = "300"
+            Dim pumpUntil As Date = Date.Now.AddSeconds(0.5)
+            FrmMainTests.WaitFor(Function() Date.Now > pumpUntil)
         End Using
     End Sub
 
