@@ -166,7 +166,7 @@ Public Class frmMain
         enableSave = True
     End Sub
 
-    Private Sub cmbConnect_Click(sender As System.Object, e As System.EventArgs) Handles cmdConnect.Click
+    Private Sub cmdConnect_Click(sender As System.Object, e As System.EventArgs) Handles cmdConnect.Click
         If SerialPort1.IsOpen Then
             'already connected, close communication and disconnect
             Me.tmrConnectionAttempts.Enabled = False
