@@ -8,7 +8,7 @@ Public Class frmMain
     Private Sub loadSettings()
         With My.Settings
             Me.cmbCOM.SelectedItem = "COM" & CStr(.COM)
-            Me.cmbBAUD.SelectedItem = "" & CStr(.BAUD)
+            Me.cmbBAUD.SelectedItem = CStr(.BAUD)
             Me.inpAddress.Text = .ADDRESS
             Me.chkSoundAlert.Checked = .soundEnabled
 
@@ -128,7 +128,7 @@ Public Class frmMain
             ' Byte 9 of the reply: value 8 flags overcurrent and value 1 flags output on. Both
             ' flags are only ever set to True, so callers must pass them in as False.
             If (result And 8) = 8 Then overcurrent = True
-            If (result And 1) = 1 Then [state] = True
+            If (result And 1) = 1 Then state = True
             Return True
         Else
             Return False
@@ -144,8 +144,7 @@ Public Class frmMain
         For I = 0 To 24
             total = total + aFrame(I)
         Next
-        Dim result As Integer = total Mod 256
-        Return result
+        Return total Mod 256
     End Function
 
     Private Sub frmMain_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
